@@ -1,0 +1,15 @@
+''' <summary>
+''' An address as a plug-in receives and returns it.
+''' </summary>
+Public Class Address
+
+    Public Property Address1 As String
+    Public Property Address2 As String
+    Public Property Address3 As String
+    Public Property City As String
+    Public Property State As String
+    Public Property PostCode As String
+    Public Property Country As String
+    Public Property PostalReference As String
+
+End Class
