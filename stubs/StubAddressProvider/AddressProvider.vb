@@ -22,9 +22,10 @@ Public Class AddressProvider
         Dim knownAddresses As New DataSet()
         knownAddresses.ReadXml(Path.Combine(AppContext.BaseDirectory, _DataFile))
 
+        Dim postCode As String = WithoutSpaces(Address.PostCode)
         Dim response As New AddressServiceResponse With {.Addresses = New List(Of Address)}
         For Each row As DataRow In knownAddresses.Tables(0).Rows
-            If String.Equals(WithoutSpaces(row.Field(Of String)("PostCode")), WithoutSpaces(Address.PostCode), StringComparison.OrdinalIgnoreCase) Then
+            If String.Equals(WithoutSpaces(row.Field(Of String)("PostCode")), postCode, StringComparison.OrdinalIgnoreCase) Then
                 response.Addresses.Add(New Address With {
                     .Address1 = row.Field(Of String)("Address1"),
                     .Address2 = row.Field(Of String)("Address2"),
