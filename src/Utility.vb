@@ -44,10 +44,9 @@ Friend Module Utility
         For Each t As Type In loadedAssembly.GetTypes
             If t.IsClass Then
                 Try
-                    Dim mapping As System.Reflection.InterfaceMapping = t.GetInterfaceMap(InterfaceType)
-                    Dim c As Object = Activator.CreateInstance(t)
+                    t.GetInterfaceMap(InterfaceType)
 
-                    Return c
+                    Return Activator.CreateInstance(t)
                 Catch
                 End Try
             End If
